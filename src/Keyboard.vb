@@ -138,7 +138,9 @@ Module Keyboard
 
     Public Sub CheckHooked()
         If Hooked() Then
+            Form1.Label5.Text = "Keyboard hooked"
         Else
+            Form1.Label5.Text = "Keyboard not hooked"
         End If
     End Sub
 
