@@ -14,6 +14,7 @@ Module Keyboard
     Public Const VK_DELETE As Integer = &H2E
     Public Const VK_F4 As Integer = &H73
     Public Const VK_STARTKEY As Integer = &H5B
+    Public Const VK_RIGHTSTARTKEY As Integer = &H5C
 
     Public KeyboardHandle As Int32
     Public altf4count As Integer = 0
@@ -26,7 +27,7 @@ Module Keyboard
     Public Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hHook As Int32) As Int32
     Public Declare Function SetWindowsHookEx Lib "user32" Alias "SetWindowsHookExA" (ByVal idHook As Int32, ByVal lpfn As KeyboardHookDelegate, ByVal hmod As Int32, ByVal dwThreadId As Int32) As Int32
     Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Int32) As Int32
-    Private Declare Function CallNextHookEx Lib "user32" (ByVal hHook As Int32, ByVal nCode As Int32, ByVal wParam As Int32, ByVal lParam As KBDLLHOOKSTRUCT) As Int32
+    Private Declare Function CallNextHookEx Lib "user32" (ByVal hHook As Int32, ByVal nCode As Int32, ByVal wParam As Int32, ByRef lParam As KBDLLHOOKSTRUCT) As Int32
     Private Declare Function GetModuleHandleA Lib "kernel32.dll" (ByVal fakezero As IntPtr) As IntPtr
 
     Public Structure KBDLLHOOKSTRUCT
@@ -43,27 +44,27 @@ Module Keyboard
         ' where the high bit &H8000 means held down. This test comes before Alt + Escape, so Ctrl
         ' + Alt + Esc is counted as Ctrl + Esc.
         If Hookstruct.vkCode = VK_ESCAPE And (GetAsyncKeyState(VK_CONTROL) And &H8000) <> 0 Then
-            HookedState("Ctrl + Esc blocked")
+            If (Hookstruct.flags And LLKHF_UP) = 0 Then HookedState("Ctrl + Esc blocked")
             Return True
         End If
 
         If Hookstruct.vkCode = VK_TAB And (Hookstruct.flags And LLKHF_ALTDOWN) <> 0 Then
-            HookedState("Alt + Tab blocked")
+            If (Hookstruct.flags And LLKHF_UP) = 0 Then HookedState("Alt + Tab blocked")
             Return True
         End If
 
         If Hookstruct.vkCode = VK_ESCAPE And (Hookstruct.flags And LLKHF_ALTDOWN) <> 0 Then
-            HookedState("Alt + Escape blocked")
+            If (Hookstruct.flags And LLKHF_UP) = 0 Then HookedState("Alt + Escape blocked")
             Return True
         End If
 
         If Hookstruct.vkCode = VK_F4 And (Hookstruct.flags And LLKHF_ALTDOWN) <> 0 Then
-            HookedState("Alt + F4 blocked")
+            If (Hookstruct.flags And LLKHF_UP) = 0 Then HookedState("Alt + F4 blocked")
             Return True
         End If
 
-        If Hookstruct.vkCode = VK_STARTKEY Then
-            HookedState("Start Menu Blocked")
+        If Hookstruct.vkCode = VK_STARTKEY Or Hookstruct.vkCode = VK_RIGHTSTARTKEY Then
+            If (Hookstruct.flags And LLKHF_UP) = 0 Then HookedState("Start Menu Blocked")
             Return True
         End If
 
@@ -117,7 +118,7 @@ Module Keyboard
             Return 1
         End If
 
-        CallNextHookEx(KeyboardHandle, Code, wParam, lParam)
+        Return CallNextHookEx(KeyboardHandle, Code, wParam, lParam)
     End Function
 
     ''' <summary>

@@ -13,7 +13,7 @@ static int ctrl_down;
 
 int SetWindowsHookExA(int idHook, HOOKPROC lpfn, int hmod, int dwThreadId) { hook = lpfn; return 1; }
 int UnhookWindowsHookEx(int hHook) { hook = 0; return 1; }
-int CallNextHookEx(int hHook, int nCode, int wParam, KBDLLHOOKSTRUCT lParam) { return 0; }
+int CallNextHookEx(int hHook, int nCode, int wParam, KBDLLHOOKSTRUCT *lParam) { return 0; }
 int GetAsyncKeyState(int vKey) { return vKey == 0x11 && ctrl_down ? 0x8000 : 0; }
 void *GetModuleHandleA(const char *name) { return (void *)0x400000; }
 
@@ -24,6 +24,7 @@ static int virtual_key(KeySym ks)
     case XK_Tab: return 0x09;
     case XK_Escape: return 0x1B;
     case XK_Super_L: return 0x5B;
+    case XK_Super_R: return 0x5C;
     case XK_Delete: return 0x2E;
     case XK_Control_L: case XK_Control_R: return 0x11;
     }
