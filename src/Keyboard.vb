@@ -28,7 +28,7 @@ Module Keyboard
     Public Declare Function SetWindowsHookEx Lib "user32" Alias "SetWindowsHookExA" (ByVal idHook As Int32, ByVal lpfn As KeyboardHookDelegate, ByVal hmod As Int32, ByVal dwThreadId As Int32) As Int32
     Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Int32) As Int32
     Private Declare Function CallNextHookEx Lib "user32" (ByVal hHook As Int32, ByVal nCode As Int32, ByVal wParam As Int32, ByRef lParam As KBDLLHOOKSTRUCT) As Int32
-    Private Declare Function GetModuleHandleA Lib "kernel32.dll" (ByVal fakezero As IntPtr) As IntPtr
+    Private Declare Function GetModuleHandleA Lib "kernel32.dll" (ByVal lpModuleName As IntPtr) As IntPtr
 
     Public Structure KBDLLHOOKSTRUCT
         Public vkCode As Integer
